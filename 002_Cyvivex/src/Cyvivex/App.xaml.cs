@@ -1,0 +1,11 @@
+namespace Cyvivex
+{
+    using System.Windows;
+
+    public class App : Application
+    {
+        public App()
+        {
+        }
+    }
+}

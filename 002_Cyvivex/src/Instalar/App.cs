@@ -1,0 +1,8 @@
+using System.Windows;
+
+namespace Instalar
+{
+    public partial class App
+    {
+    }
+}
