@@ -7,5 +7,11 @@ namespace Cyvivex
         public App()
         {
         }
+
+        [System.STAThread]
+        public static void Main()
+        {
+            new App().Run(new MainWindow());
+        }
     }
 }

@@ -5,7 +5,6 @@ using System.Linq;
 using System.Windows;
 using Microsoft.Win32;
 using System.Windows.Documents;
-using Cyvivex.Principal;
 using System.Security.Cryptography;
 
 namespace Cyvivex
