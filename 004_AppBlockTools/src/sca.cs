@@ -7,10 +7,10 @@ using System.Windows.Markup;
 
 namespace App.BlockTools
 {
-	internal sealed class PopupMenuInterop
+	public sealed class PopupMenuInterop
 	{
 		[Flags]
-		internal enum MenuItemFlags
+		public enum MenuItemFlags
 		{
 			ByCommand = 0,
 			ByPosition = 1024,
