@@ -20,6 +20,22 @@ Partial Public NotInheritable Class LayoutInfo
 		' change only inside this class.
 		Me.Inicializar()
 	End Sub
+	Private Sub Inicializar()
+		MyClass.__administrador = Nothing
+		MyClass.__layout = Nothing
+		MyClass.__bloque = Nothing
+		MyClass.__numero = 0
+		MyClass.__seleccionado = False
+		MyClass.__modificado = False
+		MyClass.__nombre_hoja = Nothing
+		MyClass.__id_bloque = ObjectId.Null
+		MyClass.__visible = False
+		MyClass.__viewport = Nothing
+		MyClass.__activo = False
+		MyClass.__indice = 0
+		MyClass.__object_id = ObjectId.Null
+		MyClass.__nombre = Nothing
+	End Sub
 	Public ReadOnly Property Nombre() As String
 		Get
 			Return MyClass.__nombre

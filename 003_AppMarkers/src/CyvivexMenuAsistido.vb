@@ -1,5 +1,14 @@
 Imports System.Windows.Forms
 
+'''<summary>Componente que contiene el menú contextual administrado</summary>
+Public NotInheritable Class ContextMenuComponents
+	Inherits System.ComponentModel.Component
+	Friend ReadOnly acManagedContextMenu As New ContextMenuStrip()
+	Protected Overrides Sub Dispose(ByVal disposing As Boolean)
+		If disposing Then MyClass.acManagedContextMenu.Dispose()
+		MyBase.Dispose(disposing)
+	End Sub
+End Class
 '''<summary>Menú contextual asistido</summary>
 Public NotInheritable Class ContextMenuHost
 	Private __control_contexto As ContextMenuComponents
@@ -75,6 +84,11 @@ Partial Public NotInheritable Class MenuEntry
 		MyClass.__etiqueta = etiqueta
 		MyClass.__identificador = identificador
 		Me.CrearPunto()
+	End Sub
+	''' <summary>Construye el elemento de menú con la etiqueta como texto y el identificador como Tag</summary>
+	Private Sub CrearPunto()
+		MyClass.__elemento = New ToolStripMenuItem(MyClass.__etiqueta)
+		MyClass.__elemento.Tag = MyClass.__identificador
 	End Sub
 	''' <summary>Obtiene o define el texto del elemento de Menú</summary>
 	Public Property Texto() As String
@@ -185,6 +199,13 @@ Partial Public NotInheritable Class MenuItem
 		MyClass.__texto = texto
 		MyClass.__posicion = posicion
 	End Sub
+	''' <summary>Tipo de elemento que nombra el entero; cualquier otro valor es Normal</summary>
+	Private Function ObtenerTipo(ByVal tipo As Integer) As MenuFlagsHelper.MenuItemKind
+		If [Enum].IsDefined(GetType(MenuFlagsHelper.MenuItemKind), tipo) Then
+			Return CType(tipo, MenuFlagsHelper.MenuItemKind)
+		End If
+		Return MenuFlagsHelper.MenuItemKind.Normal
+	End Function
 	''' <summary>
 	''' Returns the underlying integer of the kind, not the enum.
 	''' </summary>
@@ -208,4 +229,18 @@ Partial Public NotInheritable Class MenuItem
 			Return MyClass.__posicion
 		End Get
 	End Property
+End Class
+'''<summary>Tipos de elementos de menú e identificadores de grupo</summary>
+Public NotInheritable Class MenuFlagsHelper
+	Private Shared __ultimo_identificador As Integer
+	Public Enum MenuItemKind
+		Normal = 0
+		SubMenu = 1
+	End Enum
+	Private Sub New()
+	End Sub
+	''' <summary>Devuelve un identificador nuevo en cada llamada</summary>
+	Public Shared Function NuevoIdentificador() As Integer
+		Return Threading.Interlocked.Increment(__ultimo_identificador)
+	End Function
 End Class

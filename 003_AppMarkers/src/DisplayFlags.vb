@@ -13,6 +13,14 @@ Partial Public NotInheritable Class DisplayFlags
 	Public Sub New()
 		MyClass.Inicializar()
 	End Sub
+	Private Sub Inicializar()
+		MyClass.__inicio = 0
+		MyClass.__rastrear = False
+		MyClass.__hacia_cola = 0
+		MyClass.__hacia_cabeza = 0
+		MyClass.__posicion = 0
+		MyClass.__modificado = False
+	End Sub
 	Public Property Modificado() As Boolean
 		Get
 			Return MyClass.__modificado

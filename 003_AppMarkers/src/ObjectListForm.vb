@@ -40,6 +40,27 @@ Public NotInheritable Class ObjectListForm
 
     End Sub
 
+    Private Sub ObjectListForm_Load(ByVal sender As Object, ByVal e As EventArgs)
+        Me.Cursor = Cursors.WaitCursor
+    End Sub
+
+    ''' <summary>
+    ''' Muestra el mensaje, lee los bloques dinámicos del dibujo y cierra con OK.
+    ''' </summary>
+    Private Sub ObjectListForm_Shown(ByVal sender As Object, ByVal e As EventArgs)
+        Me.Refresh()
+        listaObjetos = BlockLoader.GetBlkDyn(baseDatos, transaccion, "CYVIVEX_FICH_LANDRAW_DIN")
+        Me.DialogResult = DialogResult.OK
+        Me.Close()
+    End Sub
+
+    Private Sub KeyD(ByVal sender As Object, ByVal e As KeyEventArgs)
+        If e.KeyCode = Keys.Escape Then
+            Me.DialogResult = DialogResult.Cancel
+            Me.Close()
+        End If
+    End Sub
+
     ''' <summary>
     ''' Returns Nothing until listaObjetos is set, and otherwise the same list object, so caller
     ''' changes affect the form.

@@ -50,6 +50,29 @@ Partial Public NotInheritable Class RegistryAutoComplete
 			Me.__directorios_matriz.Add(vkv.Value.Value)
 		Next
 	End Sub
+	''' <summary>Crea las colecciones y deja vacío el resto del estado</summary>
+	Private Sub RecuperarDirectorios()
+		MyClass.__proyectos = New Dictionary(Of String, HistoryEntry)
+		MyClass.__directorios = New List(Of String)
+		MyClass.__directorios_matriz = New Windows.Forms.AutoCompleteStringCollection
+		MyClass.__directorios_indices = Nothing
+		MyClass.__registro_actual = 0
+		MyClass.__proyecto_actual = Nothing
+		MyClass.__registro_directorio = Nothing
+		MyClass.__directorio_actual = Nothing
+		MyClass.__campo = Nothing
+	End Sub
+	''' <summary>
+	''' Abre HKEY_CURRENT_USER\valores, creándola si no existe, y lee de indice el número de
+	''' entradas (0 si no está). directorio y campo son los prefijos de los nombres de valor.
+	''' </summary>
+	Private Function AbrirClaveLectura(ByVal valores As String, ByVal indice As String, ByVal directorio As String, ByVal campo As String) As Microsoft.Win32.RegistryKey
+		Dim vclave As Microsoft.Win32.RegistryKey = Microsoft.Win32.Registry.CurrentUser.CreateSubKey(valores)
+		MyClass.__registro_actual = CInt(vclave.GetValue(indice, 0))
+		MyClass.__directorio_actual = directorio
+		MyClass.__campo = campo
+		Return vclave
+	End Function
 	Public ReadOnly Property AutoCompleteStringCollection() As Windows.Forms.AutoCompleteStringCollection
 		Get
 			Return MyClass.__directorios_matriz

@@ -52,4 +52,24 @@ Public NotInheritable Class ReportPreviewForm
     End Sub
 #End Region
 
+    Private Sub btGuardar_Click(ByVal sender As Object, ByVal e As EventArgs)
+        wbInforme.ShowSaveAsDialog()
+    End Sub
+
+    Private Sub btConfig_Click(ByVal sender As Object, ByVal e As EventArgs)
+        wbInforme.ShowPageSetupDialog()
+    End Sub
+
+    Private Sub btPreview_Click(ByVal sender As Object, ByVal e As EventArgs)
+        wbInforme.ShowPrintPreviewDialog()
+    End Sub
+
+    Private Sub PrintButton_Click(ByVal sender As Object, ByVal e As EventArgs)
+        wbInforme.ShowPrintDialog()
+    End Sub
+
+    Private Sub btSalir_Click(ByVal sender As Object, ByVal e As EventArgs)
+        Me.Close()
+    End Sub
+
 End Class
