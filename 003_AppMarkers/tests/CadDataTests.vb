@@ -1,7 +1,3 @@
-Imports Autodesk.AutoCAD.DatabaseServices
-Imports Autodesk.AutoCAD.ApplicationServices
-Imports Autodesk.AutoCAD.Colors
-
 Public Class CadDataTests
 	Private ReadOnly db As New Database(True, True)
 
@@ -45,7 +41,7 @@ Public Class CadDataTests
 	<Fact>
 	Public Sub BlockReferenceContextReadsDynamicReferenceAndRejectsOtherObjects()
 		Dim puerta As ObjectId = Insertar(db, BlockTableRecord.ModelSpace, "Puerta", True)
-		Application.DocumentManager.MdiActiveDocument = New Document(db)
+		Autodesk.AutoCAD.ApplicationServices.Application.DocumentManager.MdiActiveDocument = New Document(db)
 
 		Dim contexto As New CadData.BlockReferenceContext(puerta)
 		Assert.True(contexto.Existe)

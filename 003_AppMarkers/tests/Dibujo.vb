@@ -1,4 +1,3 @@
-Imports Autodesk.AutoCAD.DatabaseServices
 <Assembly: CollectionBehavior(DisableTestParallelization:=True)>
 
 ''' <summary>A drawing for the tests: the host's part, played with the AutoCAD stand-in.</summary>

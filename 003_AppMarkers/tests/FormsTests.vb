@@ -1,6 +1,3 @@
-Imports Autodesk.AutoCAD.DatabaseServices
-Imports System.IO
-
 Public Class FormsTests
 	<Fact>
 	Public Sub ObjectListFormReadsTheDrawingsDynamicBlocksAndClosesWithOK()
