@@ -255,23 +255,10 @@ namespace Autodesk.AutoCAD.DatabaseServices
     /// <summary>A drawing's summary properties: read-only, made by DatabaseSummaryInfoBuilder.</summary>
     public class DatabaseSummaryInfo
     {
-        internal DatabaseSummaryInfo(DatabaseSummaryInfoBuilder b)
-        {
-            Title = b.Title; Subject = b.Subject; Author = b.Author; Keywords = b.Keywords;
-            Comments = b.Comments; LastSavedBy = b.LastSavedBy; RevisionNumber = b.RevisionNumber;
-            HyperlinkBase = b.HyperlinkBase;
-            CustomProperties = new Dictionary<string, string>((IDictionary<string, string>)b.CustomPropertyTable);
-        }
+        internal DatabaseSummaryInfo(DatabaseSummaryInfoBuilder b) { Values = new DatabaseSummaryInfoBuilder(b); }
 
-        public string Title { get; }
-        public string Subject { get; }
-        public string Author { get; }
-        public string Keywords { get; }
-        public string Comments { get; }
-        public string LastSavedBy { get; }
-        public string RevisionNumber { get; }
-        public string HyperlinkBase { get; }
-        internal Dictionary<string, string> CustomProperties { get; }
+        internal DatabaseSummaryInfoBuilder Values { get; }
+        public string Title => Values.Title;
     }
 
     public class DatabaseSummaryInfoBuilder
@@ -281,12 +268,14 @@ namespace Autodesk.AutoCAD.DatabaseServices
             CustomPropertyTable = new Dictionary<string, string>();
         }
 
-        public DatabaseSummaryInfoBuilder(DatabaseSummaryInfo info)
+        public DatabaseSummaryInfoBuilder(DatabaseSummaryInfo info) : this(info.Values) { }
+
+        internal DatabaseSummaryInfoBuilder(DatabaseSummaryInfoBuilder b)
         {
-            Title = info.Title; Subject = info.Subject; Author = info.Author; Keywords = info.Keywords;
-            Comments = info.Comments; LastSavedBy = info.LastSavedBy; RevisionNumber = info.RevisionNumber;
-            HyperlinkBase = info.HyperlinkBase;
-            CustomPropertyTable = new Dictionary<string, string>(info.CustomProperties);
+            Title = b.Title; Subject = b.Subject; Author = b.Author; Keywords = b.Keywords;
+            Comments = b.Comments; LastSavedBy = b.LastSavedBy; RevisionNumber = b.RevisionNumber;
+            HyperlinkBase = b.HyperlinkBase;
+            CustomPropertyTable = new Dictionary<string, string>((Dictionary<string, string>)b.CustomPropertyTable);
         }
 
         public string Title { get; set; }
