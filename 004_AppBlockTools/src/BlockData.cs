@@ -697,7 +697,7 @@ namespace App.BlockTools
 			{
 				get
 				{
-					return listOIDPaper.Count;
+					return listPrp.Count;
 				}
 			}
 

@@ -180,6 +180,8 @@ namespace App.BlockTools
 			switch ( e.Key )
 			{
 				case Key.Escape:
+					dpt1.Stop();
+					dpt2.Stop();
 					DialogResult = false;
 					Close();
 					break;

@@ -167,11 +167,11 @@ namespace App.BlockTools
 		[DllImport("user32", CharSet = CharSet.Auto, EntryPoint = "DestroyMenu", ExactSpelling = true, SetLastError = true)]
 		internal static extern int DestroyMenu(int menuHandle);
 
-		[DllImport("user32", CharSet = CharSet.Auto, EntryPoint = "AppendMenu", ExactSpelling = true, SetLastError = true)]
+		[DllImport("user32", CharSet = CharSet.Auto, EntryPoint = "AppendMenu", ExactSpelling = false, SetLastError = true)]
 		internal static extern int AppendMenu(int menuHandle, MenuItemFlags flags, int itemId, string text);
 
 		[DllImport("user32", CharSet = CharSet.Auto, EntryPoint = "TrackPopupMenu", ExactSpelling = true, SetLastError = true)]
-		internal static extern int TrackPopupMenu(int menuHandle, int flags, int x, int y, int reserved, int windowHandle, ScreenRect rect);
+		internal static extern int TrackPopupMenu(int menuHandle, int flags, int x, int y, int reserved, int windowHandle, ref ScreenRect rect);
 
 		[DllImport("user32", CharSet = CharSet.Auto, EntryPoint = "TrackPopupMenu", ExactSpelling = true, SetLastError = true)]
 		internal static extern int TrackPopupMenuRaw(int menuHandle, int flags, int x, int y, int reserved, int windowHandle, int rect);
