@@ -34,6 +34,7 @@ Partial Public NotInheritable Class RegistryAutoComplete
 							If MyClass.__proyectos.ContainsKey(virp.SortKey) Then
 								vexistente = MyClass.__proyectos(virp.SortKey)
 								vexistente.Count += virp.Count
+								MyClass.__proyectos(virp.SortKey) = vexistente
 							Else
 								MyClass.__proyectos.Add(virp.SortKey, virp)
 							End If
