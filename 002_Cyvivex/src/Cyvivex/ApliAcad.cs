@@ -89,6 +89,7 @@ namespace Cyvivex
                                             apl.Idioma = idioma;
 
                                             ListApps.Add(apl);
+                                            rkClaveRegApp.Close();
                                         }
                                         break;
                                     }
@@ -96,6 +97,7 @@ namespace Cyvivex
                             }
                         }
                     }
+                    rkReg.Close();
                 }
             }
 
