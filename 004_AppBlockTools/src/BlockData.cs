@@ -36,82 +36,82 @@ namespace App.BlockTools
 			}
 
 			#region propiedades
-			public string GetSummaryEntry1()
+			public string GetTitle()
 			{
 				return docInfo.Title;
 			}
 
-			public void SetSummaryEntry1( string value )
+			public void SetTitle( string value )
 			{
 				docInfo.Title = value;
 			}
 
-			public string GetSummaryEntry2()
+			public string GetSubject()
 			{
 				return docInfo.Subject;
 			}
 
-			public void SetSummaryEntry2( string value )
+			public void SetSubject( string value )
 			{
 				docInfo.Subject = value;
 			}
 
-			public string GetSummaryEntry3()
+			public string GetComments()
 			{
 				return docInfo.Comments;
 			}
 
-			public void SetSummaryEntry3( string value )
+			public void SetComments( string value )
 			{
 				docInfo.Comments = value;
 			}
 
-			public string GetSummaryEntry4()
+			public string GetAuthor()
 			{
 				return docInfo.Author;
 			}
 
-			public void SetSummaryEntry4( string value )
+			public void SetAuthor( string value )
 			{
 				docInfo.Author = value;
 			}
 
-			public string GetSummaryEntry5()
+			public string GetKeywords()
 			{
 				return docInfo.Keywords;
 			}
 
-			public void SetSummaryEntry5( string value )
+			public void SetKeywords( string value )
 			{
 				docInfo.Keywords = value;
 			}
 
-			public string GetSummaryEntry6()
+			public string GetLastSavedBy()
 			{
 				return docInfo.LastSavedBy;
 			}
 
-			public void SetSummaryEntry6( string value )
+			public void SetLastSavedBy( string value )
 			{
 				docInfo.LastSavedBy = value;
 			}
 
-			public string GetSummaryEntry7()
+			public string GetRevisionNumber()
 			{
 				return docInfo.RevisionNumber;
 			}
 
-			public void SetSummaryEntry7( string value )
+			public void SetRevisionNumber( string value )
 			{
 				docInfo.RevisionNumber = value;
 			}
 
-			public string GetSummaryEntry8()
+			public string GetHyperlinkBase()
 			{
 				return docInfo.HyperlinkBase;
 			}
 
-			public void SetSummaryEntry8( string value )
+			public void SetHyperlinkBase( string value )
 			{
 				docInfo.HyperlinkBase = value;
 			}
@@ -124,12 +124,12 @@ namespace App.BlockTools
 		public sealed class TextStyleInfo
 		{
 			private double factorEscala;
-			private ObjectId layerID;
+			private ObjectId estiloID;
 			private double alturaTXT;
 			private double anguloOblicuo;
 			private AnnotativeStates anotativo;
 			private string fuente;
-			private string nombreLayer;
+			private string nombreEstilo;
 
 			/// <summary>
 			/// Description: Constructor de la clase.
@@ -139,7 +139,7 @@ namespace App.BlockTools
 			{
 				Nombre = nombre;
 				SetScaleFactor( 1.0 );
-				layerID = ObjectId.Null;
+				estiloID = ObjectId.Null;
 				AlturaTexto = 0.0;
 				AngOblicuo = 0.0;
 				Anotativo = AnnotativeStates.True;
@@ -163,7 +163,7 @@ namespace App.BlockTools
 			{
 				get
 				{
-					return layerID;
+					return estiloID;
 				}
 			}
 
@@ -225,11 +225,11 @@ namespace App.BlockTools
 			{
 				get
 				{
-					return nombreLayer;
+					return nombreEstilo;
 				}
 				set
 				{
-					nombreLayer = value;
+					nombreEstilo = value;
 				}
 			}
 
@@ -456,7 +456,7 @@ namespace App.BlockTools
 			private DynamicBlockReferencePropertyCollection dbrpC;
 			private string nRef;
 			private string nBlq;
-			private int p = 0;
+			private int numProps = 0;
 
 			/// <summary>
 			/// Constructor. Se especifica el objeto.
@@ -602,11 +602,11 @@ namespace App.BlockTools
 			{
 				get
 				{
-					return p;
+					return numProps;
 				}
 				private set
 				{
-					p = value;
+					numProps = value;
 				}
 			}
 			#endregion  // propiedades públicas
@@ -730,12 +730,12 @@ namespace App.BlockTools
 		/// </summary>
 		public sealed class DynamicPropertyInfo
 		{
-			public ObjectId PropertyId;
+			public ObjectId BlockId;
 			public string PropertyName;
 			public string PropertyDescription;
 			public short NumericCode;
 			public bool IsReadOnly;
-			public bool IsConstrained;
+			public bool IsShown;
 			public DynamicBlockReferencePropertyUnitsType UnitsType;
 			public object CurrentValue;
 			private readonly object lValorAtributo = new object();
@@ -747,12 +747,12 @@ namespace App.BlockTools
 			/// <param name="p">Propiedades de bloque dinámico</param>
 			public DynamicPropertyInfo( DynamicBlockReferenceProperty p )
 			{
-				PropertyId = p.BlockId;
+				BlockId = p.BlockId;
 				PropertyName = p.PropertyName;
 				PropertyDescription = p.Description;
 				NumericCode = p.PropertyTypeCode;
 				IsReadOnly = p.ReadOnly;
-				IsConstrained = p.Show;
+				IsShown = p.Show;
 				UnitsType = p.UnitsType;  // Returns the units type used in this property
 				CurrentValue = p.Value;  // Sets or gets the value for this dynamic block property
 				foreach ( var v in p.GetAllowedValues() )

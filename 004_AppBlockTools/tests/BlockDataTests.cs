@@ -49,7 +49,7 @@ namespace App.BlockTools.Tests
                 Assert.Equal("Puerta", puerta.BTR.Name);
                 Assert.Equal("Puerta", puerta.NombreBloque);
                 Assert.Equal("Ancho", puerta.ListaPropiedades.Single().PropertyName);
-                Assert.Equal(puerta1, puerta.ListaPropiedades.Single().PropertyId);
+                Assert.Equal(puerta1, puerta.ListaPropiedades.Single().BlockId);
                 Assert.Equal(new[] { ventana }, lista["Ventana"].ListaBlqDin);
             }
         }
@@ -69,10 +69,10 @@ namespace App.BlockTools.Tests
             var info = new BlockData.SummaryInfo();
 
             Assert.Equal(new[] { "Planta", "Vivienda", "Borrador", "Ana", "puertas", "Luis", "3", "http://localhost/" },
-                new[] { info.GetSummaryEntry1(), info.GetSummaryEntry2(), info.GetSummaryEntry3(), info.GetSummaryEntry4(),
-                        info.GetSummaryEntry5(), info.GetSummaryEntry6(), info.GetSummaryEntry7(), info.GetSummaryEntry8() });
-            info.SetSummaryEntry1("Alzado");
-            Assert.Equal("Alzado", info.GetSummaryEntry1());
+                new[] { info.GetTitle(), info.GetSubject(), info.GetComments(), info.GetAuthor(),
+                        info.GetKeywords(), info.GetLastSavedBy(), info.GetRevisionNumber(), info.GetHyperlinkBase() });
+            info.SetTitle("Alzado");
+            Assert.Equal("Alzado", info.GetTitle());
             Assert.Equal("Planta", db.SummaryInfo.Title);
         }
 
