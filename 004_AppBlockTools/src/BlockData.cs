@@ -370,7 +370,7 @@ namespace App.BlockTools
 
 			public void SetLineWeight( LineWeight value )
 			{
-				grosorL = new LineWeight?( value );
+				grosorL = value;
 			}
 
 			public bool? Inutilizada

@@ -59,7 +59,7 @@ namespace App.BlockTools
 		private void loadBlock()
 		{
 			BlockLoader.BlockReader = new BlockLoader.BlockReadHandler( BlockLoader.GetBlkDyn );
-			IAsyncResult iar = BlockLoader.BlockReader.BeginInvoke( mydBase, myTrans, "CYVIVEX_FICH_LANDRAW_DIN", new AsyncCallback( loadBlockCallBack ), null );
+			BlockLoader.BlockReader.BeginInvoke( mydBase, myTrans, "CYVIVEX_FICH_LANDRAW_DIN", new AsyncCallback( loadBlockCallBack ), null );
 		}
 
 		private void loadBlockCallBack( IAsyncResult result )

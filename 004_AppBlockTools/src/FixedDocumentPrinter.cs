@@ -30,7 +30,6 @@ namespace App.BlockTools
 			Size pageSize = new Size(printableArea.Width - 40f, printableArea.Height - 40f);
 			FixedDocument document = new FixedDocument();
 			toPrint.Measure(pageSize);
-			Size desiredSize = toPrint.DesiredSize;
 			toPrint.Arrange(new Rect(20.0, 20.0, pageSize.Width, pageSize.Height));
 			PageContent pageContent = new PageContent();
 			FixedPage fixedPage = new FixedPage();
@@ -46,8 +45,7 @@ namespace App.BlockTools
 		{
 			get
 			{
-				PrinterSettings printerSettings = new PrinterSettings();
-				return printerSettings.PrinterName;
+				return new PrinterSettings().PrinterName;
 			}
 		}
 

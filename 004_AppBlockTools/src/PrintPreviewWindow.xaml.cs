@@ -1,4 +1,3 @@
-using System;
 using System.Windows;
 
 namespace App.BlockTools
@@ -16,18 +15,12 @@ namespace App.BlockTools
 		public PrintPreviewWindow( string informe )
 		: this()
 		{
-			System.IO.StreamWriter fich = new System.IO.StreamWriter(
+			using ( System.IO.StreamWriter fich = new System.IO.StreamWriter(
 				System.IO.Path.Combine( System.IO.Path.GetTempPath(), "CYVIVEX_Informe.htm" ),
-				false, System.Text.Encoding.Unicode );
-			try
+				false, System.Text.Encoding.Unicode ) )
 			{
 				fich.Write( informe );
 				fich.WriteLine();
-			}
-			finally
-			{
-				if ( fich != null )
-					((IDisposable)fich).Dispose();
 			}
 			 
 			Browser.Navigate( System.IO.Path.Combine( System.IO.Path.GetTempPath(), "CYVIVEX_Informe.htm" ) );
