@@ -128,7 +128,7 @@ Partial Public NotInheritable Class CadData
 			End Set
 		End Property
 
-		Public Property Category() As String
+		Public Property RevisionNumber() As String
 			Get
 				Return MyClass._builder.RevisionNumber
 			End Get
@@ -277,7 +277,7 @@ Partial Public NotInheritable Class CadData
 		''' any value between is an ACI index; for example, 7 gives ByAci 7. Setting Color
 		''' directly leaves this index unchanged.
 		''' </summary>
-		Public Property DNISombra() As Short
+		Public Property IndiceColor() As Short
 			Get
 				Return MyClass._indiceColor
 			End Get
@@ -614,27 +614,27 @@ Partial Public NotInheritable Class CadData
 		Public BlockId As ObjectId
 		Public PropertyName As String
 		Public Description As String
-		Public DisplayOrder As Short
+		Public PropertyTypeCode As Short
 		Public IsReadOnly As Boolean
 		Public IsVisible As Boolean
 		Public UnitsType As DynamicBlockReferencePropertyUnitsType
-		Public DefaultValue As Object
+		Public CurrentValue As Object
 
 		Private _valores As Object = New Object
 		Private _listaValores As New List(Of Object)
 		''' <summary>
-		''' The property is read once, at construction. DefaultValue holds its Value at that
+		''' The property is read once, at construction. CurrentValue holds its Value at that
 		''' moment, and later changes to the block reference are not reflected here.
 		''' </summary>
 		Public Sub New(ByVal propiedad As DynamicBlockReferenceProperty)
 			MyClass.BlockId = propiedad.BlockId
 			MyClass.PropertyName = propiedad.PropertyName
 			MyClass.Description = propiedad.Description
-			MyClass.DisplayOrder = propiedad.PropertyTypeCode
+			MyClass.PropertyTypeCode = propiedad.PropertyTypeCode
 			MyClass.IsReadOnly = propiedad.ReadOnly
 			MyClass.IsVisible = propiedad.VisibleInCurrentVisibilityState
 			MyClass.UnitsType = propiedad.UnitsType
-			MyClass.DefaultValue = propiedad.Value
+			MyClass.CurrentValue = propiedad.Value
 			Dim _prop As Object
 			' GetAllowedValues is called twice: once to fill ListaValores and once to clone
 			' into Valores. The two containers are separate, so adding to one does not change

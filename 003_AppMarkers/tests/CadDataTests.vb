@@ -11,7 +11,7 @@ Public Class CadDataTests
 
 		Dim editor As New CadData.SummaryInfoEditor()
 		Assert.Equal({"Planta", "Vivienda", "Ana", "puertas", "Borrador", "Luis", "http://localhost/", "3"},
-			{editor.Title, editor.Subject, editor.Author, editor.Keywords, editor.Comments, editor.LastSavedBy, editor.HyperlinkBase, editor.Category})
+			{editor.Title, editor.Subject, editor.Author, editor.Keywords, editor.Comments, editor.LastSavedBy, editor.HyperlinkBase, editor.RevisionNumber})
 		Assert.Equal("P-01", editor.Propiedad("Proyecto"))
 		Assert.Equal("", editor.Propiedad("Cliente"))
 		editor.Propiedad("Cliente") = "Cyvivex"
@@ -21,21 +21,21 @@ Public Class CadDataTests
 	End Sub
 
 	<Fact>
-	Public Sub DNISombraMapsByBlockByLayerAndAciAndRefusesOutOfRange()
+	Public Sub IndiceColorMapsByBlockByLayerAndAciAndRefusesOutOfRange()
 		Dim capa As New CadData.EntityProperties("Muros")
-		capa.DNISombra = 0
+		capa.IndiceColor = 0
 		Assert.Equal(ColorMethod.ByBlock, capa.Color.ColorMethod)
-		capa.DNISombra = 256
+		capa.IndiceColor = 256
 		Assert.Equal(ColorMethod.ByLayer, capa.Color.ColorMethod)
-		capa.DNISombra = 7
+		capa.IndiceColor = 7
 		Assert.Equal(ColorMethod.ByAci, capa.Color.ColorMethod)
 		Assert.Equal(7S, capa.Color.ColorIndex)
 
 		Dim antes As Color = capa.Color
-		Dim ex = Assert.Throws(Of Autodesk.AutoCAD.Runtime.Exception)(Sub() capa.DNISombra = 257)
+		Dim ex = Assert.Throws(Of Autodesk.AutoCAD.Runtime.Exception)(Sub() capa.IndiceColor = 257)
 		Assert.Equal(Autodesk.AutoCAD.Runtime.ErrorStatus.OutOfRange, ex.ErrorStatus)
 		Assert.Same(antes, capa.Color)
-		Assert.Equal(7S, capa.DNISombra)
+		Assert.Equal(7S, capa.IndiceColor)
 	End Sub
 
 	<Fact>
@@ -61,7 +61,7 @@ Public Class CadDataTests
 		Dim propiedad As New DynamicBlockReferenceProperty("Ancho", 0.9, 0.8, 0.9) With {.Description = "Ancho de hoja"}
 		Dim info As New CadData.DynamicBlockPropertyInfo(propiedad)
 		Assert.Equal("Ancho de hoja", info.Description)
-		Assert.Equal(0.9, info.DefaultValue)
+		Assert.Equal(0.9, info.CurrentValue)
 		Assert.Equal(New Object() {0.8, 0.9}, info.Valores)
 		info.ListaValores.Add(1.0)
 		Assert.Equal(2, info.Valores.Length)
