@@ -242,14 +242,12 @@ Partial Public NotInheritable Class CadData
 		Public Sub New(ByVal nombre As String)
 			MyClass.Nombre = nombre
 			MyClass.Color = Nothing
-			Dim vbandera As Nullable(Of Boolean) = Nothing
-			MyClass.Visible = vbandera
-			MyClass.Imprimir = vbandera
-			MyClass.Bloquear = vbandera
-			MyClass.Capturar = vbandera
+			MyClass.Visible = Nothing
+			MyClass.Imprimir = Nothing
+			MyClass.Bloquear = Nothing
+			MyClass.Capturar = Nothing
 			MyClass.Estilo = Nothing
-			Dim vobjeto As ObjectId = Nothing
-			MyClass.ObjectId = vobjeto
+			MyClass.ObjectId = Nothing
 			MyClass.GrosorDeLinea = LineWeight.LineWeight000
 			MyClass.Tipolinea = Nothing
 			MyClass.Transparencia = New Transparency(TransparencyMethod.ErrorValue)
@@ -399,9 +397,7 @@ Partial Public NotInheritable Class CadData
 		''' document open this fails outside the handler.
 		''' </summary>
 		Public Sub New(ByVal oid As ObjectId)
-			Dim db As Database
 			Dim doc As Document = Autodesk.AutoCAD.ApplicationServices.Application.DocumentManager.MdiActiveDocument
-			db = doc.Database
 			Dim vedt As Editor = doc.Editor
 			Dim vtm As Autodesk.AutoCAD.ApplicationServices.TransactionManager = doc.TransactionManager
 			Dim tr As Transaction = vtm.StartTransaction()
