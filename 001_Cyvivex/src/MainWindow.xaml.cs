@@ -49,15 +49,15 @@ namespace Cyvivex
         try
         {
 
-          clave = item.ClaveReg + @"\Applications\";
+          clave = item.ClaveReg + Vars.SUBCLVAPP;
           key = Microsoft.Win32.Registry.LocalMachine.OpenSubKey(clave);
           if (key == null) continue;
           subKeyNames = key.GetSubKeyNames();
-          if (subKeyNames.Contains("cyvivexConvEstat"))
+          if (subKeyNames.Contains(Vars.NOMCLVAPP))
           {
             try
             {
-              Microsoft.Win32.Registry.LocalMachine.DeleteSubKeyTree(clave + "cyvivexConvEstat");
+              Microsoft.Win32.Registry.LocalMachine.DeleteSubKeyTree(clave + Vars.NOMCLVAPP);
             }
             catch
             {
@@ -76,10 +76,10 @@ namespace Cyvivex
       if (!bOk)
       {
         Hide();
-        string sMsg = string.Format("«Conversor de Bloques Dinámicos 1.4 para AutoCAD 2011 a 2015» " + Properties.Resources.MsgErrDins03, Msg01Mas("", Properties.Resources.MsgErrDins03a, Properties.Resources.MsgErrDins03s, listErr.Count));
+        string sMsg = string.Format("«" + Vars.DESCRIP + "» " + Properties.Resources.MsgErrDins03, Msg01Mas("", Properties.Resources.MsgErrDins03a, Properties.Resources.MsgErrDins03s, listErr.Count));
         foreach (string item in listErr)
           sMsg = sMsg + Environment.NewLine + item;
-        MessageBox.Show(sMsg, "Conversor de Bloques Dinámicos  © 2014 Cyvivex S.L.", MessageBoxButton.OK, MessageBoxImage.Warning);
+        MessageBox.Show(sMsg, Vars.TITUL + Vars.CPYRGHT, MessageBoxButton.OK, MessageBoxImage.Warning);
       }
     }
 
@@ -97,10 +97,10 @@ namespace Cyvivex
 
     private void WindowLoaded(object sender, RoutedEventArgs e)
     {
-      Title = "Instalador  © 2014 Cyvivex S.L.";
+      Title = "Instalador" + Vars.CPYRGHT;
       this.TbMensaje.Inlines.Clear();
       this.TbMensaje.Inlines.Add("Desinstalando\n");
-      this.TbMensaje.Inlines.Add(new Bold(new Run("«Conversor de Bloques Dinámicos 1.4 para AutoCAD 2011 a 2015»")));
+      this.TbMensaje.Inlines.Add(new Bold(new Run("«" + Vars.DESCRIP + "»")));
       this.TbMensaje.Inlines.Add("\n" + Properties.Resources.MsgDins01 + "\n\n");
       this.TbMensaje.Inlines.Add(new Italic(new Run(Properties.Resources.MsgEspere)));
       this._dpt1 = new DispatcherTimer();

@@ -26,9 +26,9 @@ namespace Cyvivex
 
             if (LAppsInst == null)
             {
-                MessageBox.Show(Properties.Resources.MsgErrIns01 + " «Conversor de Bloques Dinámicos 1.4 para AutoCAD 2011 a 2015» " +
+                MessageBox.Show(Properties.Resources.MsgErrIns01 + " «" + Vars.DESCRIP + "» " +
                                 Properties.Resources.MsgErrIns02,
-                                "Conversor de Bloques Dinámicos  © 2014 Cyvivex S.L.",
+                                Vars.TITUL + Vars.CPYRGHT,
                                 MessageBoxButton.OK, 
                                 MessageBoxImage.Exclamation);
                 _salir = true;
@@ -60,7 +60,7 @@ namespace Cyvivex
             {
                 if (!apli.Selec) continue;
 
-                string claveConvEstat = apli.ClaveReg + "\\Applications\\cyvivexConvEstat";
+                string claveConvEstat = apli.ClaveReg + Vars.SUBCLVAPP + Vars.NOMCLVAPP;
 
                 try
                 {
@@ -70,7 +70,7 @@ namespace Cyvivex
 
                     if (regConvEstat != null)
                     {
-                        regConvEstat.SetValue("DESCRIPTION", "Conversor de Bloques Dinámicos 1.4 para AutoCAD 2011 a 2015", RegistryValueKind.String);
+                        regConvEstat.SetValue("DESCRIPTION", Vars.DESCRIP, RegistryValueKind.String);
                         regConvEstat.SetValue("LOADCTRLS", 0x2, RegistryValueKind.DWord);
                         regConvEstat.SetValue("LOADER", rutaDirPyGen, RegistryValueKind.String);
                         regConvEstat.SetValue("MANAGED", 1, RegistryValueKind.DWord);
@@ -88,7 +88,7 @@ namespace Cyvivex
 
             if (!aplOk)
             {
-                string msgBox = String.Format("«Conversor de Bloques Dinámicos 1.4 para AutoCAD 2011 a 2015» " +
+                string msgBox = String.Format("«" + Vars.DESCRIP + "» " +
                                               Properties.Resources.MsgErrIns03,
                                               Msg01Mas("", Properties.Resources.MsgErrIns03a, Properties.Resources.MsgErrIns03s, 
                                                        aplErr.Count));
@@ -96,7 +96,7 @@ namespace Cyvivex
                 {
                     msgBox += "\n" + msg;
                 }
-                MessageBox.Show(msgBox, "Conversor de Bloques Dinámicos  © 2014 Cyvivex S.L.", MessageBoxButton.OK, MessageBoxImage.Exclamation);
+                MessageBox.Show(msgBox, Vars.TITUL + Vars.CPYRGHT, MessageBoxButton.OK, MessageBoxImage.Exclamation);
             }
         }
 
@@ -129,10 +129,10 @@ namespace Cyvivex
                 return;
             }
 
-            Title = "Instalador  © 2014 Cyvivex S.L.";
+            Title = "Instalador" + Vars.CPYRGHT;
             TbMensaje.Inlines.Clear();
             TbMensaje.Inlines.Add(Properties.Resources.MsgSelec01 + "\n");
-            TbMensaje.Inlines.Add(new Bold(new Run("«Conversor de Bloques Dinámicos 1.4 para AutoCAD 2011 a 2015»")));
+            TbMensaje.Inlines.Add(new Bold(new Run("«" + Vars.DESCRIP + "»")));
             BtAceptar.IsEnabled = false;
 
             TbMensaje2.Text = "0 aplicaciones";
