@@ -130,9 +130,7 @@ namespace Cyvivex
 
     void Dpt1TimerTick2(object sender, EventArgs e)
     {
-      decimal contador = this._contador;
-      this._contador = contador + 1;
-      if (contador > (decimal)(int)(this._dMin / (double)this._dTick) || this._sW.ElapsedMilliseconds > this._dMin)
+      if (this._contador++ > (int)(this._dMin / this._dTick) || this._sW.ElapsedMilliseconds > this._dMin)
       {
         if (this._finalizado)
         {
