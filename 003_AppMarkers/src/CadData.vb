@@ -583,7 +583,7 @@ Partial Public NotInheritable Class CadData
 		''' Returns the collection created in the constructor. Callers fill it in place, and the
 		''' reference never changes.
 		''' </summary>
-		Public ReadOnly Property DynamicBlockReferenceProperties() As ObjectIdCollection
+		Public ReadOnly Property ListaBlqDin() As ObjectIdCollection
 			Get
 				Return MyClass._ids
 			End Get
