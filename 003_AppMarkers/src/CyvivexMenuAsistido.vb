@@ -50,7 +50,7 @@ End Class
 '''<summary>Punto del menú contextual</summary>
 Partial Public NotInheritable Class MenuEntry
 
-	Private __punto As ItemFlags = Nothing
+	Private __punto As MenuItemFlags = Nothing
 	Private __etiqueta As String
 	Private __identificador As Int32
 	Private __elemento As ToolStripMenuItem
@@ -67,7 +67,7 @@ Partial Public NotInheritable Class MenuEntry
 	''' <param name="etiqueta">Etiqueta del nuevo punto del menú</param>
 	''' <param name="identificador">Identificador del punto de menú</param>
 	Public Sub New(ByVal etiqueta As String, ByVal identificador As Int32)
-		' Without an ItemFlags argument, __punto keeps its initial Nothing, which Punto
+		' Without a MenuItemFlags argument, __punto keeps its initial Nothing, which Punto
 		' converts with CInt.
 		MyClass.__etiqueta = etiqueta
 		MyClass.__identificador = identificador
@@ -79,7 +79,7 @@ Partial Public NotInheritable Class MenuEntry
 	''' <param name="etiqueta">Nombre del nuevo punto del menú</param>
 	''' <param name="identificador">Identificador del punto de menú</param>
 	''' <param name="punto">Punto del Menú</param>
-	Public Sub New(ByVal etiqueta As String, ByVal identificador As Int32, ByVal punto As ItemFlags)
+	Public Sub New(ByVal etiqueta As String, ByVal identificador As Int32, ByVal punto As MenuItemFlags)
 		MyClass.__punto = punto
 		MyClass.__etiqueta = etiqueta
 		MyClass.__identificador = identificador
